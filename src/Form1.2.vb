@@ -6,8 +6,6 @@ Imports System.ComponentModel
 Partial Public Class Form1
     Inherits System.Windows.Forms.Form
 
-    Const CRLF As String = ControlChars.CrLf
-
     ''' <summary>
     ''' Sorts DataAdr ascending with Data kept in step, so each byte keeps its address. Duplicates
     ''' are removed only when allowed, then the range is checked. Returns 0 on success, 1 on
@@ -320,8 +318,12 @@ FehlerTIMER:
         Call ReadRS232InBuffer()
     End Sub
 
-    Private Sub Button5_Click(sender As Object, e As EventArgs)
-
+    Private Sub Button5_Click(sender As Object, e As EventArgs) Handles Button5.Click
+        ' Disabled while it runs: the backup ends in a connect, whose PerformClick on Button5 is
+        ' then ignored.
+        Button5.Enabled = False
+        GetMenuSettingsFromECU()
+        Button5.Enabled = True
     End Sub
 
 
@@ -360,7 +362,7 @@ FehlerTIMER:
         InQ_Len = 0
     End Sub
 
-    Private Sub Button6_Click(sender As Object, e As EventArgs)
+    Private Sub Button6_Click(sender As Object, e As EventArgs) Handles ECUProgram_Button.Click
         ProgramECU()
     End Sub
 
@@ -407,6 +409,60 @@ FehlerTIMER:
     Private Sub Button2_Click(sender As Object, e As EventArgs)
         Call RS232ByteOut(ACK)
     End Sub
+
+    Public Sub DoDelay(ms As Integer)
+        DoDelayTimer.Interval = ms
+        DoDelayTimer_Flag = False
+        DoDelayTimer.Enabled = True
+        Do
+            Application.DoEvents()
+        Loop Until DoDelayTimer_Flag
+        DoDelayTimer.Enabled = False
+    End Sub
+
+    Private Sub TimeOut_Timer_Tick(sender As Object, e As EventArgs) Handles TimeOut_Timer.Tick
+        ' Counts down and stays at zero.
+        If TimeOut_Cnt <> 0 Then TimeOut_Cnt = TimeOut_Cnt - 1
+    End Sub
+
+    Private Sub SendInitSeqTimer_Tick(sender As Object, e As EventArgs) Handles SendInitSeqTimer.Tick
+        ' SYNC is resent on every tick until the bootloader answers with SLAVE_ACK.
+        Do While SeqTimer_STATE_G = 0 And SerialPort1.IsOpen AndAlso SerialPort1.BytesToRead <> 0
+            If GetRS232Byte() = SLAVE_ACK Then SeqTimer_STATE_G = 1
+        Loop
+        If SeqTimer_STATE_G = 0 Then RS232ByteOut(SYNC)
+    End Sub
+
+    ''' <summary>
+    ''' Sends one frame: length low and high, Cmd, SubCmd, ByteArray(0..Len-1), then the 16-bit
+    ''' sum of Cmd to the last data byte, low byte first. Returns 1 when the frame is answered with
+    ''' SLAVE_ACK within Tries sends, else 0. A reply frame after the ACK stays in the port.
+    ''' </summary>
+    Private Function TransmitDataBlock(Cmd As Byte, SubCmd As Integer, Len As Integer, Tries As Integer) As Byte
+        Dim ii As Integer
+        Dim Cs As UInt32 = Cmd + (SubCmd And 255)
+        For ii = 0 To Len - 1
+            Cs = Cs + ByteArray(ii)
+        Next
+        Do While Tries > 0
+            Tries = Tries - 1
+            RS232ByteOut_silent(Len And 255)
+            RS232ByteOut_silent((Len >> 8) And 255)
+            RS232ByteOut_silent(Cmd)
+            RS232ByteOut_silent(SubCmd And 255)
+            If Actual_UsedComIdx_G <> 0 And SerialPort1.IsOpen Then SerialPort1.Write(ByteArray, 0, Len)
+            RS232ByteOut_silent(Cs And 255)
+            RS232ByteOut_silent((Cs >> 8) And 255)
+            TimeOut_Cnt = 10
+            Do While SerialPort1.BytesToRead = 0 And TimeOut_Cnt <> 0
+                My.Application.DoEvents()
+            Loop
+            If SerialPort1.BytesToRead <> 0 Then
+                If SerialPort1.ReadByte() = SLAVE_ACK Then Return 1
+            End If
+        Loop
+        Return 0
+    End Function
 
     Private Sub Timer2_Tick(sender As Object, e As EventArgs) Handles Timer2.Tick
         ' Counts down and stays at zero.

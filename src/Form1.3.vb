@@ -178,6 +178,18 @@ EndJmp:
     End Sub
 
     ''' <summary>
+    ''' Names the unit after its boot ID: low byte 8 is a fuel station (as in AssignBuffer2ID).
+    ''' </summary>
+    Private Function Get_EngIdText(lb As Byte, hb As Byte) As String
+        If lb = 8 Then Return "FuelStation " & Make2DigitHex(lb, hb, 0, 0)
+        Return "Turbine-ECU " & Make2DigitHex(lb, hb, 0, 0)
+    End Function
+
+    Private Sub Abort_Button_Click(sender As Object, e As EventArgs) Handles Abort_Button.Click
+        AbortButtonPressed_G = True
+    End Sub
+
+    ''' <summary>
     ''' Builds the ID string in this order: high byte, low byte, then the subcode bytes. A subcode
     ''' byte of 255 counts as 0, and a 0/0 subcode is left out. Examples: (&amp;H1A, &amp;H03, 255,
     ''' 255) gives "031A"; (&amp;H1A, &amp;H03, 1, 2) gives "031A0102".
@@ -687,6 +699,7 @@ FileInfoErr:
         CsHb = (Cs >> 8) And 255
         ZzLb = ByteArray(Anz2 + 4)
         ZzHb = ByteArray(Anz2 + 5)
+        SubCmd_G = ByteArray(3)
 
         If CsLb = ZzLb And CsHb = ZzHb Then
             Ma2 = 1

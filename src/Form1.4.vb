@@ -11,37 +11,45 @@ Partial Public Class Form1
         If (AutoRestoreStats.Checked Or AutoRestoreLimits.Checked) And ECU_FlashValid_G = 1 Then
             SelectMenusUsed_ECUread()
             Status_Label.Text = "Backup: switching mode..." : ProgressBar1.Value = 5 : Percent_Label.Text = Str(ProgressBar1.Value) & "%" : ProgressBar1.Visible = True : Percent_Label.Visible = True
-            If ECU_connected_G Then TransmitDataBlock(4, 0, 0, 2)
-            ShowRs232_g = True : ShowCom_g = True
-            ' The port is reopened at the selected rate. If no rate is selected, the old rate
-            ' stays.
-            SerialPort1.Close()
-            If RadioButton1.Checked = True Then
-                SerialPort1.BaudRate = 9600
-            ElseIf RadioButton5.Checked = True Then
-                SerialPort1.BaudRate = 19200
-            ElseIf RadioButton2.Checked = True Then
-                SerialPort1.BaudRate = 38400
-            ElseIf RadioButton3.Checked = True Then
-                SerialPort1.BaudRate = 57600
-            ElseIf RadioButton4.Checked = True Then
-                SerialPort1.BaudRate = 115200
-            End If
-            SerialPort1.Open() : ClrInQ()
-            ' Up to 12 handshakes within a 15 s GeneralTimer window. Progress after k tries is
-            ' k/12*100, so 3 tries show 25%.
-            Dim i As Short = 12 : GeneralTimer.Enabled = False : My.Application.DoEvents() : GeneralTimer.Interval = 15000 : GeneralTimer_Flag = 0 : GeneralTimer.Enabled = True
-            For k = 1 To i
-                ProgressBar1.Value = k / i * 100 : Percent_Label.Text = Str(ProgressBar1.Value) & "%" : My.Application.DoEvents()
-                ECU_Error_g = 0 : SendBefAndGetHS("1,RTY,0")
-                ' Stop at the first good handshake, or when GeneralTimer_Flag has been set.
-                GeneralTimer.Enabled = False : My.Application.DoEvents() : If ECU_Error_g = 0 Or GeneralTimer_Flag >= 1 Then Exit For
-                GeneralTimer.Enabled = True
-            Next k : GeneralTimer.Enabled = False
+            SwitchECU2Application()
             ' The backup is read and saved only if the last handshake succeeded. After that the
             ' normal connect runs.
             If ECU_Error_g = 0 Then ECU_connected_G = False : ZeroErrCnts() : Status_Label.Text = "Backup: save current settings..." : ReadEnvironmentFromECU() : WriteEnvironment2Disk(ECU_savFile_G) : Connect_Button.Enabled = True : AllowEmail_G = True : Connect_Button.PerformClick()
         End If
+    End Sub
+    ''' <summary>
+    ''' Restarts the ECU from its bootloader into its application (when connected), reopens the port
+    ''' at the rate of the ticked radio button and handshakes with "1,RTY,0"; ECU_Error_g is 0 on
+    ''' success.
+    ''' </summary>
+    Sub SwitchECU2Application()
+        If ECU_connected_G Then TransmitDataBlock(4, 0, 0, 2)
+        ShowRs232_g = True : ShowCom_g = True
+        ' The port is reopened at the selected rate. If no rate is selected, the old rate
+        ' stays.
+        SerialPort1.Close()
+        If RadioButton1.Checked = True Then
+            SerialPort1.BaudRate = 9600
+        ElseIf RadioButton5.Checked = True Then
+            SerialPort1.BaudRate = 19200
+        ElseIf RadioButton2.Checked = True Then
+            SerialPort1.BaudRate = 38400
+        ElseIf RadioButton3.Checked = True Then
+            SerialPort1.BaudRate = 57600
+        ElseIf RadioButton4.Checked = True Then
+            SerialPort1.BaudRate = 115200
+        End If
+        SerialPort1.Open() : ClrInQ()
+        ' Up to 12 handshakes within a 15 s GeneralTimer window. Progress after k tries is
+        ' k/12*100, so 3 tries show 25%.
+        Dim i As Short = 12 : GeneralTimer.Enabled = False : My.Application.DoEvents() : GeneralTimer.Interval = 15000 : GeneralTimer_Flag = 0 : GeneralTimer.Enabled = True
+        For k = 1 To i
+            ProgressBar1.Value = k / i * 100 : Percent_Label.Text = Str(ProgressBar1.Value) & "%" : My.Application.DoEvents()
+            ECU_Error_g = 0 : SendBefAndGetHS("1,RTY,0")
+            ' Stop at the first good handshake, or when GeneralTimer_Flag has been set.
+            GeneralTimer.Enabled = False : My.Application.DoEvents() : If ECU_Error_g = 0 Or GeneralTimer_Flag >= 1 Then Exit For
+            GeneralTimer.Enabled = True
+        Next k : GeneralTimer.Enabled = False
     End Sub
     Sub WriteEnvironment2Disk(ByVal FileName As String)
         Dim m, p As Integer : Dim anz As Integer : Dim s As String : Dim f1 As String
@@ -361,6 +369,87 @@ Get_next_Par:       cData = SendBefAndGetHS("1,RPS," & Str(m) & "," & Str(p) & "
     Sub IncrBadErrCnt()
         ' The label shows echo errors / bad errors.
         Bad_Err_Cnt = Bad_Err_Cnt + 1 : EchoErrCnt_Label.Text = Str(Echo_Err_Cnt) & "/" & Str(Bad_Err_Cnt)
+    End Sub
+    Sub IncrRetryErrCnt()
+        Echo_Err_Cnt = Echo_Err_Cnt + 1 : Total_Err_Cnt = Total_Err_Cnt + 1 : EchoErrCnt_Label.Text = Str(Echo_Err_Cnt) & "/" & Str(Bad_Err_Cnt)
+        RS232.TotalErrCnt_Label.Text = Str(Total_Err_Cnt)
+    End Sub
+    Sub ZeroErrCnts()
+        Echo_Err_Cnt = 0 : Total_Err_Cnt = 0 : Bad_Err_Cnt = 0 : EchoErrCnt_Label.Text = Str(Echo_Err_Cnt) & "/" & Str(Bad_Err_Cnt)
+        RS232.TotalErrCnt_Label.Text = Str(Total_Err_Cnt)
+    End Sub
+
+    Sub SendString2Com(ByVal s As String)
+        RS232SendString(s & Chr(13))
+    End Sub
+    Function ReadLineFromCOM(ByVal ms As Integer) As String ' one line up to Chr(13), "" when nothing comes within ms
+        Dim s As String = "" : Dim c As Integer
+        ReadLineTimer.Enabled = False : ReadLineTimer.Interval = ms : ReadLineTimer_TimeOut = False : ReadLineTimer.Enabled = True
+        Do
+            If SerialPort1.BytesToRead <> 0 Then
+                c = SerialPort1.ReadByte() : If c = 13 Then Exit Do
+                If c <> 10 Then s = s & Chr(c)
+            Else
+                My.Application.DoEvents()
+            End If
+        Loop Until ReadLineTimer_TimeOut
+        ReadLineTimer.Enabled = False : ReadLineFromCOM = s
+    End Function
+    Private Sub RS232Timer_Tick(sender As Object, e As EventArgs) Handles RS232Timer.Tick
+        RS232TimeOut = 1
+    End Sub
+    Private Sub GeneralTimer_Tick(sender As Object, e As EventArgs) Handles GeneralTimer.Tick
+        GeneralTimer_Flag = GeneralTimer_Flag + 1
+    End Sub
+    Private Sub SearchComsTimer_Tick(sender As Object, e As EventArgs) Handles SearchComsTimer.Tick
+        GetSerialPortNames()
+    End Sub
+
+    Sub SelectMenusUsed_ECUread()
+        ' Menus are picked by name, so both menu sets of AssignBuffer2ID are covered; INFO is always read.
+        Dim m As Integer : Dim n As String
+        For m = 0 To AnzMenus
+            n = UCase(Men_MenName(m))
+            Men_Used(m) = InStr(n, "INFO") > 0 Or (AutoRestoreStats.Checked And InStr(n, "STATISTICS") > 0) Or (AutoRestoreLimits.Checked And InStr(n, "LIMITS") > 0) _
+                Or (SaveBasicPump.Checked And (InStr(n, "BASIC") > 0 Or InStr(n, "PUMP") > 0))
+        Next m
+    End Sub
+
+    ''' <summary>
+    ''' Writes the settings of a file made by WriteEnvironment2Disk back into the ECU: each named
+    ''' parameter of a used menu whose change flag is set gets the saved value (a list item as its
+    ''' index), clamped to the limits of the running firmware. "1,WEE,2" stores them.
+    ''' </summary>
+    Sub ReWriteOldSettings2ECU(ByVal FileName As String)
+        Dim m, p, j As Integer : Dim l, n, t As String : Dim v As Double : Dim q As Integer
+        If Not My.Computer.FileSystem.FileExists(FileName) Then MsgBox("No backup file: " & FileName) : Exit Sub
+        Status_Label.Text = "Restore: switching mode..." : ProgressBar1.Value = 5 : Percent_Label.Text = Str(ProgressBar1.Value) & "%" : ProgressBar1.Visible = True : Percent_Label.Visible = True
+        SwitchECU2Application()
+        If ECU_Error_g <> 0 Then Status_Label.Text = "Restore: no answer from ECU!" : Exit Sub
+        ECU_connected_G = False : ZeroErrCnts() : SelectMenusUsed_ECUread() : ReadMenuStructureFromECU()
+        Status_Label.Text = "Restore: write settings..." : m = 0
+        For Each l In Split(Replace(My.Computer.FileSystem.ReadAllText(FileName), Chr(13), ""), Chr(10))
+            q = InStr(2, l, "'")
+            If Strings.Left(l, 6) = "Menu :" Then
+                m = Val(Mid(l, 7))
+            ElseIf Strings.Left(l, 1) = "'" And q > 0 And Men_Used(m) Then
+                n = Mid(l, 2, q - 2) : t = Trim(Mid(l, InStr(q, l, ":") + 1))
+                If Strings.Left(t, 3) = "!!!" Then t = Mid(t, 4)
+                For p = 0 To Men_AnzMenPar(m) - 1
+                    If Men_ParName(m, p) = n And Men_ChEn(m, p) Then
+                        v = Val(t)
+                        If Men_ItSel(m, p) Then
+                            For j = 0 To Men_ParMax(m, p)
+                                If Men_ParItNam(m, p, j) = t Then v = j
+                            Next j
+                        End If
+                        Men_ParVal(m, p) = LimitRange(v, Men_ParMin(m, p), Men_ParMax(m, p)) : WriteParValToECU(m, p)
+                        Exit For
+                    End If
+                Next p
+            End If
+        Next l
+        SendBefAndGetHS("1,WEE,2") : ProgressBar1.Visible = False : Percent_Label.Visible = False
     End Sub
 
 End Class

@@ -40,6 +40,57 @@ Partial Public Class Form1
         End Try
 
     End Sub
+    ''' <summary>
+    ''' Mails the unit's state through the server and sender of App.config's mailSettings, to the
+    ''' typed-in address (ToUser 1) or to the service address itself (ToUser 0). Kind 1 (programming
+    ''' result) attaches the screenshots. Failures are noted in TextBox_Info.
+    ''' </summary>
+    Sub SendMail(ByVal Subject As String, ByVal Kind As Integer, ByVal ToUser As Integer)
+        Dim Smtp As System.Net.Configuration.SmtpSection = System.Configuration.ConfigurationManager.GetSection("system.net/mailSettings/smtp")
+        Dim ToAdr As String = Smtp.From
+        If ToUser = 1 Then ToAdr = EmailAdress.Text
+        If ToAdr = "" Then TextBox_Info.Text = TextBox_Info.Text & vbCrLf & "Mail '" & Subject & "' not sent: no email adress" : Exit Sub
+        Try
+            Using Mail As New System.Net.Mail.MailMessage(Smtp.From, ToAdr, AppName_G & ": " & Subject, Status_Label.Text & vbCrLf & BootInfo_Label.Text & vbCrLf & FlashInfo_Label.Text _
+                                                          & vbCrLf & "UUID: " & ECU_UUID_Text_G & vbCrLf & "File: " & FileName_G)
+                If Kind = 1 Then
+                    DoSnapshot()
+                    For Each f As String In {"ScreenShot.jpg", "ScreenFull.jpg"}
+                        If File.Exists(f) Then Mail.Attachments.Add(New System.Net.Mail.Attachment(f))
+                    Next
+                End If
+                Using Client As New System.Net.Mail.SmtpClient()
+                    Client.Send(Mail)
+                End Using
+            End Using
+        Catch ex As Exception
+            TextBox_Info.Text = TextBox_Info.Text & vbCrLf & "Mail '" & Subject & "' not sent: " & ex.Message
+        End Try
+    End Sub
+
+    Sub ShowLimited()
+        ' Transfer and upload buttons only while all menus are enabled.
+        Button1.Visible = All_Menus_Enabled_Flag
+        Button4.Visible = All_Menus_Enabled_Flag
+        Button8.Visible = All_Menus_Enabled_Flag
+    End Sub
+
+    Private Sub Button6_Click_1(sender As Object, e As EventArgs) Handles Button6.Click
+        ReWriteOldSettings2ECU(ECU_savFile_G)
+    End Sub
+
+    Private Sub LoadFile2Box_Click(sender As Object, e As EventArgs) Handles LoadFile2Box.Click
+        If Not File.Exists(ECU_savFile_G) Then MsgBox("No backup file: " & ECU_savFile_G) : Exit Sub
+        RS232.InfoText.Text = My.Computer.FileSystem.ReadAllText(ECU_savFile_G)
+        RS232.Show()
+    End Sub
+
+    Private Sub Button7_Click(sender As Object, e As EventArgs) Handles Button7.Click
+        Dim fW As StreamWriter = My.Computer.FileSystem.OpenTextFileWriter(ECU_savFile_G, False)
+        fW.WriteLine(RS232.InfoText.Text)
+        fW.Close()
+    End Sub
+
     Private Sub Button9_Click_1(sender As Object, e As EventArgs)
 
     End Sub
@@ -75,7 +126,7 @@ Partial Public Class Form1
 
     Private Sub TextBox1_LostFocus(sender As Object, e As EventArgs) Handles EmailAdress.LostFocus
         ' Written on every focus loss, so the stored address is the last text left in the box.
-        SaveSetting("JatCatUpdater", "Settings", "email", EmailAdress.Text)
+        SaveSetting("LorriViaUpdater", "Settings", "email", EmailAdress.Text)
     End Sub
 
     Private Sub Button9_Click_3(sender As Object, e As EventArgs) Handles Button9.Click
@@ -233,12 +284,13 @@ Partial Public Class Form1
         ' a .h file was selected,
         If openFileDialog1.ShowDialog() = System.Windows.Forms.DialogResult.OK Then
             fs = openFileDialog1.FileName
-            fds = openFileDialog1.InitialDirectory
+            fds = Path.GetDirectoryName(fs) & Path.DirectorySeparatorChar
 
             If InStr(fs, ".") > 0 Then
-                ' Example: "C:\t\Definitions.h" is cut at the first dot to "C:\t\Definitions",
-                ' then the five characters of "C:\t\" are removed, leaving "Definitions"; hn
-                ' becomes "C:\t\Definitions" and the first output "C:\t\Definitions-out.h".
+                ' Example: "D:\h\Definitions.h" is cut at the first dot to "D:\h\Definitions",
+                ' then its folder "D:\h\" is removed, leaving "Definitions"; hn becomes
+                ' "D:\h\Definitions", so the outputs lie beside the chosen file, the first
+                ' "D:\h\Definitions-out.h".
                 fn = Mid$(fs, 1, InStr(fs, ".") - 1)
                 fn = Mid$(fn, Len(fds) + 1)
             End If

@@ -103,7 +103,6 @@ Partial Class Form1
         'SerialPort1
         '
         Me.SerialPort1.BaudRate = 57600
-        Me.SerialPort1.ParityReplace = CType(0, Byte)
         Me.SerialPort1.WriteBufferSize = 4096
         '
         'ChangeComPort_Button

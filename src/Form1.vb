@@ -143,6 +143,8 @@ Partial Public Class Form1
     Public DoDelayTimer_Flag As Boolean
     Public StartTime_g As Double
     Public FileInfo_G As String
+    Public Erg As Integer
+    Public AnzDataBytesFILE_G As UInt32
 
 
     Public Men_ParName(11, 100) As String
