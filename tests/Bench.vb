@@ -16,10 +16,14 @@ Public Class Bench
     Public ReadOnly Answers As New Queue(Of String)
     Public ReadOnly Dialogs As New List(Of String)
     Private ReadOnly Cable As Process
+    Private Mail As Process
     Private ReadOnly User As New Windows.Forms.Timer With {.Interval = 100}
 
     ''' <summary>Cable and firmware host; the ECU stand-in only when withEcu.</summary>
     Public Sub New(Optional withEcu As Boolean = True)
+        ' run.sh test puts a sink in place of /dev/ttyS0, the console, which the program would
+        ' otherwise open when it steps through the ports.
+        If Environment.GetEnvironmentVariable("WELLANEX_NS") <> "1" Then Throw New InvalidOperationException("run the tests with: bash run.sh test")
         Directory.CreateDirectory(Path.Combine(Dir, "hexfiles"))
         For Each f In Directory.GetFiles(Path.Combine(StubsDir, "hexfiles"))
             File.Copy(f, Path.Combine(Dir, "hexfiles", Path.GetFileName(f)))
@@ -52,6 +56,38 @@ Public Class Bench
         Form.Show()
         Pump(300)
         Return Form
+    End Function
+
+    ''' <summary>Runs action on the UI thread after ms, e.g. a click while another click is busy.</summary>
+    Public Shared Sub Later(ms As Integer, action As Action)
+        Dim t As New Windows.Forms.Timer With {.Interval = ms}
+        AddHandler t.Tick, Sub()
+                               t.Stop() : action()
+                           End Sub
+        t.Start()
+    End Sub
+
+    ''' <summary>Starts Python's smtpd DebuggingServer on the port of the tests' App.config.</summary>
+    Public Function StartMailServer() As Text.StringBuilder
+        Dim out As New Text.StringBuilder
+        Mail = New Process With {.StartInfo = New ProcessStartInfo("python3", "-u -m smtpd -n -c DebuggingServer localhost:2526") With {
+            .UseShellExecute = False, .RedirectStandardOutput = True, .RedirectStandardError = True}}
+        AddHandler Mail.OutputDataReceived, Sub(o, e)
+                                                SyncLock out
+                                                    out.AppendLine(e.Data)
+                                                End SyncLock
+                                            End Sub
+        Mail.Start() : Mail.BeginOutputReadLine() : Mail.BeginErrorReadLine()
+        WaitFor(Function()
+                    Try
+                        Using c As New Net.Sockets.TcpClient("localhost", 2526)
+                        End Using
+                        Return True
+                    Catch ex As Net.Sockets.SocketException
+                        Return False
+                    End Try
+                End Function, 20)
+        Return out
     End Function
 
     Public Sub Click(b As Button)
@@ -106,6 +142,7 @@ Public Class Bench
             WellaNex.My.MyProject.Forms.RS232 = Nothing
         End If
         Host.Stop()
+        If Mail IsNot Nothing AndAlso Not Mail.HasExited Then Mail.Kill()
         If Not Cable.HasExited Then Cable.Kill()
         Cable.WaitForExit()
         File.Delete(PortName)

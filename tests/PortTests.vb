@@ -1,0 +1,24 @@
+Public Class PortTests
+    <Fact>
+    Public Sub ChangeComPortOpensTheNextListedPort()
+        Using b As New Bench(withEcu:=False)
+            Dim f = b.Start()
+            Assert.True(f.ListBox1.Items.Count >= 2)
+            Assert.True(f.ChangeComPort_Button.Enabled)
+            b.Click(f.ChangeComPort_Button)
+            Assert.Equal(f.ListBox1.Items(1), f.Label_UsedPort.Text)
+            Assert.Equal(f.ListBox1.Items(1), f.SerialPort1.PortName)
+            Assert.True(f.SerialPort1.IsOpen)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub CloseComPortClosesThePort()
+        Using b As New Bench(withEcu:=False)
+            Dim f = b.Start()
+            b.Click(f.ClosePort_Button)
+            Assert.False(f.SerialPort1.IsOpen)
+            Assert.Equal("---", f.Label_UsedPort.Text)
+        End Using
+    End Sub
+End Class
