@@ -449,7 +449,7 @@ Get_next_Par:       cData = SendBefAndGetHS("1,RPS," & Str(m) & "," & Str(p) & "
                 Next p
             End If
         Next l
-        SendBefAndGetHS("1,WEE,2") : ProgressBar1.Visible = False : Percent_Label.Visible = False
+        SendBefAndGetHS("1,WEE,2") : ProgressBar1.Visible = False : Percent_Label.Visible = False : Status_Label.Text = "Restore: settings written!"
     End Sub
 
 End Class

@@ -92,6 +92,7 @@ Public Class EcuStub
     ' Bootloader frame: length low, high, command, subcommand, data, 16-bit sum of command..data.
     Private Sub Frame(lenLow As Integer)
         Dim len = lenLow + ReadByte() * 256
+        If len > 2048 Then Return          ' no frame (e.g. text sent to the bootloader)
         Dim cmd = ReadByte(), subCmd = ReadByte()
         Dim data(len - 1) As Byte
         Dim sum = cmd + subCmd
