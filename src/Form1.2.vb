@@ -450,7 +450,9 @@ FehlerTIMER:
             RS232ByteOut_silent((Len >> 8) And 255)
             RS232ByteOut_silent(Cmd)
             RS232ByteOut_silent(SubCmd And 255)
-            If Actual_UsedComIdx_G <> 0 And SerialPort1.IsOpen Then SerialPort1.Write(ByteArray, 0, Len)
+            For ii = 0 To Len - 1
+                RS232ByteOut_silent(ByteArray(ii))
+            Next
             RS232ByteOut_silent(Cs And 255)
             RS232ByteOut_silent((Cs >> 8) And 255)
             TimeOut_Cnt = 10

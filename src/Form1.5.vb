@@ -49,10 +49,10 @@ Partial Public Class Form1
         Dim Smtp As System.Net.Configuration.SmtpSection = System.Configuration.ConfigurationManager.GetSection("system.net/mailSettings/smtp")
         Dim ToAdr As String = Smtp.From
         If ToUser = 1 Then ToAdr = EmailAdress.Text
-        If ToAdr = "" Then TextBox_Info.Text = TextBox_Info.Text & vbCrLf & "Mail '" & Subject & "' not sent: no email adress" : Exit Sub
+        If ToAdr = "" Then TextBox_Info.Text = TextBox_Info.Text & CRLF & "Mail '" & Subject & "' not sent: no email adress" : Exit Sub
         Try
-            Using Mail As New System.Net.Mail.MailMessage(Smtp.From, ToAdr, AppName_G & ": " & Subject, Status_Label.Text & vbCrLf & BootInfo_Label.Text & vbCrLf & FlashInfo_Label.Text _
-                                                          & vbCrLf & "UUID: " & ECU_UUID_Text_G & vbCrLf & "File: " & FileName_G)
+            Using Mail As New System.Net.Mail.MailMessage(Smtp.From, ToAdr, AppName_G & ": " & Subject, Status_Label.Text & CRLF & BootInfo_Label.Text & CRLF & FlashInfo_Label.Text _
+                                                          & CRLF & "UUID: " & ECU_UUID_Text_G & CRLF & "File: " & FileName_G)
                 If Kind = 1 Then
                     DoSnapshot()
                     For Each f As String In {"ScreenShot.jpg", "ScreenFull.jpg"}
@@ -64,7 +64,7 @@ Partial Public Class Form1
                 End Using
             End Using
         Catch ex As Exception
-            TextBox_Info.Text = TextBox_Info.Text & vbCrLf & "Mail '" & Subject & "' not sent: " & ex.Message
+            TextBox_Info.Text = TextBox_Info.Text & CRLF & "Mail '" & Subject & "' not sent: " & ex.Message
         End Try
     End Sub
 

@@ -74,8 +74,7 @@ Public Class EcuStub
                     line.Append(ChrW(b))
                 End If
             Loop
-        Catch ex As EndOfStreamException
-        Catch ex As IOException
+        Catch ex As IOException            ' also the end of the stream: the cable is gone
         End Try
     End Sub
 
