@@ -287,13 +287,14 @@ Partial Public Class Form1
             fds = Path.GetDirectoryName(fs) & Path.DirectorySeparatorChar
 
             If InStr(fs, ".") > 0 Then
-                ' Example: "D:\h\Definitions.h" is cut at the first dot to "D:\h\Definitions",
-                ' then its folder "D:\h\" is removed, leaving "Definitions"; hn becomes
-                ' "D:\h\Definitions", so the outputs lie beside the chosen file, the first
-                ' "D:\h\Definitions-out.h".
-                fn = Mid$(fs, 1, InStr(fs, ".") - 1)
-                fn = Mid$(fn, Len(fds) + 1)
+                ' Example: "D:\h.1\Definitions.h" loses its folder "D:\h.1\", and the rest is cut at
+                ' its first dot, leaving "Definitions"; hn becomes "D:\h.1\Definitions", so the
+                ' outputs lie beside the chosen file, the first "D:\h.1\Definitions-out.h".
+                fn = Mid$(fs, Len(fds) + 1)
+                fn = Mid$(fn, 1, InStr(fn & ".", ".") - 1)
             End If
+        Else
+            Exit Sub
         End If
         Dim hn As String
         hn = fds + fn     'defnitions.h
@@ -314,6 +315,8 @@ Partial Public Class Form1
                 fn2 = Mid$(fs2, 1, InStr(fs2, ".") - 1)
                 fn2 = Mid$(fn2, Len(fds2) + 1)
             End If
+        Else
+            Exit Sub
         End If
         Dim hn2 As String
         hn2 = fds2 + fn2
@@ -364,11 +367,13 @@ Partial Public Class Form1
             file3 = My.Computer.FileSystem.OpenTextFileWriter(fns2, False)
         Catch ex As Exception
             MsgBox("Error, file seems to be in use:" + fns2)
+            file1.Close() : file2.Close() : Exit Sub
         End Try
         Try
             file7 = My.Computer.FileSystem.OpenTextFileWriter(fn3, False)
         Catch ex As Exception
             MsgBox("Error, file seems to be in use:" + fn3)
+            file1.Close() : file2.Close() : file3.Close() : Exit Sub
         End Try
 
 
@@ -709,6 +714,7 @@ Partial Public Class Form1
 
         Next
         file7.WriteLine("---------- ENDE der gleichen Definitionen  -------------")
+        file1.Close()
         file2.Close()
         file3.Close()
         file7.Close()
