@@ -196,6 +196,8 @@ Partial Public Class Form1
 
         Call GetSerialPortNames()
 
+        ' An open error goes to OpenErr, whose Resume Next takes the ComError branch below.
+        On Error GoTo OpenErr
         For ii = P To ComPorts_found_G
             If SerialPort1.IsOpen Then
                 Actual_UsedComIdx_G = 0
@@ -226,6 +228,7 @@ Partial Public Class Form1
         Label_UsedPort.Text = "---"
         Return 0
 
+OpenErr:
         MsgBox("Serial Port Open Error" & Str(Err.Number))
         ComError = Err.Number
         Resume Next
@@ -616,53 +619,57 @@ HELPERROR:
         ' Record length 1 makes each FilePut write a single byte. File number 1 is shared with
         ' ReadByteFromFile, so no other file may use number 1 while this is open.
         FileOpen(1, FName, OpenMode.Binary, OpenAccess.ReadWrite, OpenShare.Default, 1)
+        ' FileClose runs in Finally, so an error while writing does not leave file number 1 open.
+        Try
 
-        Pos_G = 0        ' Adress_Position_Pointer
-        Dim s As String
+            Pos_G = 0        ' Adress_Position_Pointer
+            Dim s As String
 
-        'Set Every Byte+Position with function EnCode(b,p) 
-        'Write StringHeader one char after the other
-        'Add At End of Every string a SINGLE!!! CRC-Value
-        'Calculate CRC for all Bytes by adding b+p+CRC
-        'If CRC > 32768 then CRC=CRC mod 32768
-        'Decoding works just reverse
+            'Set Every Byte+Position with function EnCode(b,p) 
+            'Write StringHeader one char after the other
+            'Add At End of Every string a SINGLE!!! CRC-Value
+            'Calculate CRC for all Bytes by adding b+p+CRC
+            'If CRC > 32768 then CRC=CRC mod 32768
+            'Decoding works just reverse
 
 
-        s = MakeFixedLenString("LanveVanBinaryFile", 20)
-        ' Header layout: field widths 20,20,20,20,20,5,5,10,12,12,12 total 156 bytes, and each
-        ' field is followed by a 6-byte CRC text. That puts 222 bytes in front of the data block.
-        SendStringAndCRC2File(s)
+            s = MakeFixedLenString("LanveVanBinaryFile", 20)
+            ' Header layout: field widths 20,20,20,20,20,5,5,10,12,12,12 total 156 bytes, and each
+            ' field is followed by a 6-byte CRC text. That puts 222 bytes in front of the data block.
+            SendStringAndCRC2File(s)
 
-        s = MakeFixedLenString(DateString, 20)
-        SendStringAndCRC2File(s)
-        s = MakeFixedLenString(TimeOfDay, 20)
-        SendStringAndCRC2File(s)
-        s = MakeFixedLenString("ECU-V11.000", 20)
-        SendStringAndCRC2File(s)
-        s = MakeFixedLenString("ECU-V11.201", 20)
-        SendStringAndCRC2File(s)
-        s = MakeFixedLenString("10", 5)              ' Version des Files 010=V0.1
-        SendStringAndCRC2File(s)
-        s = MakeFixedLenString("0", 5)               ' Status des Filesd
-        SendStringAndCRC2File(s)
-        s = MakeFixedLenString(SerialNo_G, 10)
-        SendStringAndCRC2File(s)
-        ' Str adds a leading space for positive numbers. For example, 134217728 becomes "
-        ' 134217728", which is 10 chars and fits in 12.
-        s = MakeFixedLenString(Str(LinStartAdress), 12)
-        SendStringAndCRC2File(s)
-        s = MakeFixedLenString(Str(DataAdr(0)), 12)
-        SendStringAndCRC2File(s)
-        s = MakeFixedLenString(Str(DataAdr(EndIdx_G)), 12)
-        SendStringAndCRC2File(s)
+            s = MakeFixedLenString(DateString, 20)
+            SendStringAndCRC2File(s)
+            s = MakeFixedLenString(TimeOfDay, 20)
+            SendStringAndCRC2File(s)
+            s = MakeFixedLenString("ECU-V11.000", 20)
+            SendStringAndCRC2File(s)
+            s = MakeFixedLenString("ECU-V11.201", 20)
+            SendStringAndCRC2File(s)
+            s = MakeFixedLenString("10", 5)              ' Version des Files 010=V0.1
+            SendStringAndCRC2File(s)
+            s = MakeFixedLenString("0", 5)               ' Status des Filesd
+            SendStringAndCRC2File(s)
+            s = MakeFixedLenString(SerialNo_G, 10)
+            SendStringAndCRC2File(s)
+            ' Str adds a leading space for positive numbers. For example, 134217728 becomes "
+            ' 134217728", which is 10 chars and fits in 12.
+            s = MakeFixedLenString(Str(LinStartAdress), 12)
+            SendStringAndCRC2File(s)
+            s = MakeFixedLenString(Str(DataAdr(0)), 12)
+            SendStringAndCRC2File(s)
+            s = MakeFixedLenString(Str(DataAdr(EndIdx_G)), 12)
+            SendStringAndCRC2File(s)
 
-        Dim ii As Integer
-        CRC16 = 0
-        For ii = 0 To EndIdx_G
-            Call SendByte2File(Data(ii))
-        Next
-        Call SendCRC162File()
-        FileClose(1)
+            Dim ii As Integer
+            CRC16 = 0
+            For ii = 0 To EndIdx_G
+                Call SendByte2File(Data(ii))
+            Next
+            Call SendCRC162File()
+        Finally
+            FileClose(1)
+        End Try
 
     End Sub
     Private Function MakeFixedLenString(s As String, l As Integer) As String
@@ -725,7 +732,7 @@ HELPERROR:
     End Sub
     Private Function ReadByteFromFile() As Byte
         Dim b As Byte
-        Dim LP As Byte
+        Dim LP As Long
         On Error GoTo FehlerRead
 
         LP = Loc(1)     'Test
@@ -753,7 +760,7 @@ FehlerRead:
     Private Function EnCode(b As Byte, p As Byte) As Byte
         CRC16 = CRC16 + b
         CRC16 = CRC16 Mod 32768
-        b = (b + p) Mod 256
+        b = (CInt(b) + p) Mod 256
         Return b
     End Function
     Private Function DeCode(b As Byte, p As Byte) As Byte

@@ -21,4 +21,22 @@ Public Class PortTests
             Assert.Equal("---", f.Label_UsedPort.Text)
         End Using
     End Sub
+
+    <Fact>
+    Public Sub APortThatIsGoneIsReportedAndLeftClosed()
+        Const Gone As String = "/dev/ttyUSB7"
+        Using b As New Bench(withEcu:=False)
+            Process.Start("ln", "-sf /dev/pts/gone " & Gone).WaitForExit()
+            Try
+                Dim f = b.Start()
+                f.Actual_UsedComIdx_G = f.ListBox1.Items.IndexOf(Gone)
+                b.Click(f.ChangeComPort_Button)
+                Assert.StartsWith("Serial Port Open Error", b.Dialogs.Last())
+                Assert.Equal("---", f.Label_UsedPort.Text)
+                Assert.False(f.SerialPort1.IsOpen)
+            Finally
+                File.Delete(Gone)
+            End Try
+        End Using
+    End Sub
 End Class
