@@ -496,6 +496,7 @@ EndWOCheckJumpLabel2:
 
 FileInfoErr:
         On Error GoTo 0
+        FileClose(2)
         File_Info_Label.Text = "---"
         File_Version_Label.Text = "---"
         File_ID_Label.Text = "---"

@@ -65,15 +65,15 @@ Partial Public Class Form1
                     If Men_ItSel(m, p) Then ' Check only List-Parameters...
                         On Error GoTo Limit_Errx
                         ' For list parameters the value is the index into the item names. An index
-                        ' out of range jumps to Limit_Errx.
-                        anz = Men_ParVal(m, p) : If anz > 99 Then GoTo Limit_OK
+                        ' out of range (or above 99) jumps to Limit_Errx.
+                        anz = Men_ParVal(m, p) : If anz > 99 Then Err.Raise(9)
                         s = s & Men_ParItNam(m, p, anz) & Chr(10)
                         GoTo Limit_OK
 ' The value is clamped in memory too, and the line is marked with "!!!".
 Limit_Errx:             If Men_ParVal(m, p) < Men_ParMin(m, p) Then Men_ParVal(m, p) = Men_ParMin(m, p)
                         If Men_ParVal(m, p) > Men_ParMax(m, p) Then Men_ParVal(m, p) = Men_ParMax(m, p)
                         s = s & "!!!"
-                        s = s & Men_ParItNam(m, p, Men_ParVal(m, p)) & Chr(10)
+                        s = s & Men_ParItNam(m, p, Men_ParVal(m, p)) & Chr(10) : Resume Limit_OK
 Limit_OK:               On Error GoTo 0
                     Else
                         s = s & Men_ParVal_s(m, p) & Chr(10)
@@ -134,7 +134,7 @@ Try_Again:
         ' A range error is not retried. It ends the call with code 2.
         If Strings.Right(RS232Ret, 2) = "PR" Then
             MsgBox("Parameter Range Error") : RS232.RS232InfoL.Text = "RS232 Error: Parameter range" : IncrBadErrCnt()
-            RS232.send.Text = RS232.send.Text & "PR error ---> EXIT !" & Chr(10) : IncrBadErrCnt() : retval = 2 : GoTo Err_Exit
+            RS232.send.Text = RS232.send.Text & "PR error ---> EXIT !" & Chr(10) : retval = 2 : GoTo Err_Exit
         End If
         ' Any character outside 32..126 is treated as a garbled reply and retried. Once retries
         ' run out, the code is 11.
@@ -201,7 +201,7 @@ Get_Kommas:
             For p = 0 To Men_AnzMenPar(m) - 1
                 MenParStr = "P_" & Format(p, "") & "_"
                 SaveSetting("LorriViaUpdater", matS, MenParStr & "NAM", Men_ParName(m, p))
-                SaveSetting("LorriViaUpdater", matS, MenParStr & "VAL", Men_ParVal(m, p))
+                SaveSetting("LorriViaUpdater", matS, MenParStr & "VAL", Str(Men_ParVal(m, p)))
                 SaveSetting("LorriViaUpdater", matS, MenParStr & "MIN", Str(Men_ParMin(m, p)))
                 SaveSetting("LorriViaUpdater", matS, MenParStr & "MAX", Str(Men_ParMax(m, p)))
                 SaveSetting("LorriViaUpdater", matS, MenParStr & "CHEN", Str(Men_ChEn(m, p)))
@@ -230,10 +230,10 @@ Try_Again:              Try : SaveSetting("LorriViaUpdater", matS, MenParStr & "
                 Men_ParVal(m, p) = Val(GetSetting("LorriViaUpdater", matS, MenParStr & "VAL", 0))
                 Men_ParMin(m, p) = Val(GetSetting("LorriViaUpdater", matS, MenParStr & "MIN", 0))
                 Men_ParMax(m, p) = Val(GetSetting("LorriViaUpdater", matS, MenParStr & "MAX", 0))
-                ' Only a stored value starting with " F" means False. A missing key, whose default
-                ' is "false", reads as True.
-                If UCase(Strings.Left(GetSetting("LorriViaUpdater", matS, MenParStr & "CHEN", "false"), 2)) = " F" Then Men_ChEn(m, p) = False Else Men_ChEn(m, p) = True
-                If UCase(Strings.Left(GetSetting("LorriViaUpdater", matS, MenParStr & "ITSEL", "false"), 2)) = " F" Then Men_ItSel(m, p) = False Else Men_ItSel(m, p) = True
+                ' A stored value starting with "F" (Str gives "False") means False, as does a missing
+                ' key, whose default is "false".
+                If UCase(Strings.Left(LTrim(GetSetting("LorriViaUpdater", matS, MenParStr & "CHEN", "false")), 1)) = "F" Then Men_ChEn(m, p) = False Else Men_ChEn(m, p) = True
+                If UCase(Strings.Left(LTrim(GetSetting("LorriViaUpdater", matS, MenParStr & "ITSEL", "false")), 1)) = "F" Then Men_ItSel(m, p) = False Else Men_ItSel(m, p) = True
                 If Men_ItSel(m, p) Then
                     For i = 0 To Men_ParMax(m, p)
                         MenParStr = "P_" & Format(p, "") & "_" & Format(i, "") & "_"
@@ -246,7 +246,7 @@ Try_Again:              Try : SaveSetting("LorriViaUpdater", matS, MenParStr & "
 
     Sub GetParValFromECU(ByVal m As Integer, ByVal p As Integer)
         Dim cData As String : cData = SendBefAndGetHS("1,RPA," & Str(m) & "," & Str(p)) : ZerlegeDaten(cData)
-        If ErrCode_g = 0 Then Men_ParVal(m, p) = ComPar_val(3) : Men_ParVal_s(m, p) = ComPar_s(3) Else IncrBadErrCnt()
+        If ErrCode_g = 0 And ComPar_Anz = 1 Then Men_ParVal(m, p) = ComPar_val(3) : Men_ParVal_s(m, p) = ComPar_s(3) Else IncrBadErrCnt()
     End Sub
     Sub WriteParValToECU(ByVal m As Integer, ByVal p As Integer)
         ' Format follows the current culture, so 1,5 becomes "1.5" before sending.
@@ -303,7 +303,7 @@ Again:  cData = SendBefAndGetHS(",RMI," & Str(m)) : ZerlegeDaten(cData)
         ' RMI must return exactly three data fields. It is tried up to four times.
         If ComPar_Anz <> 3 Then 'get Parameter Count,...
             cReps = cReps + 1 : If cReps < 4 Then RS232.send.Text = RS232.send.Text & "RMI, ParCntErr, ---> Retry" & Chr(10) : GoTo Again
-            RS232.send.Text = RS232.send.Text & "RMI, ParCntErr, ---> Exit!" & Chr(10) : IncrBadErrCnt() : ErrCode_g = 1
+            RS232.send.Text = RS232.send.Text & "RMI, ParCntErr, ---> Exit!" & Chr(10) : ErrCode_g = 1
         End If
         If ErrCode_g = 0 Then
             ' With SysCode "9876" the parameter count comes from the third data field.
@@ -343,8 +343,8 @@ Again:
                 Men_ItSel(m, p) = False
             End If
             If Men_ItSel(m, p) Then
-                cReps = 0
                 For j As Integer = 0 To Men_ParMax(m, p)
+                    cReps = 0
 Get_next_Par:       cData = SendBefAndGetHS("1,RPS," & Str(m) & "," & Str(p) & "," & Str(j)) : ZerlegeDaten(cData)
                     If ComPar_Anz <> 1 Then
                         cReps = cReps + 1

@@ -1,3 +1,4 @@
+Imports Stubs
 Imports System.Text.RegularExpressions
 
 Public Class BackupTests
@@ -7,6 +8,8 @@ Public Class BackupTests
 
     <Fact>
     Public Sub ConnectBacksUpOnceAndEcu2FileBacksUpAgain()
+        Dim culture = Threading.Thread.CurrentThread.CurrentCulture
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("de-DE")
         Using b As New Bench()
             b.Ecu.Menus(7)(0).Value = 77
             Dim f = b.Start()
@@ -21,14 +24,20 @@ Public Class BackupTests
             Assert.Equal(saved.TrimEnd(), WellaNex.My.MyProject.Forms.RS232.InfoText.Text.TrimEnd())
             Assert.Equal("10231", GetSetting("LorriViaUpdater", "Settings", "SerNo"))
             Assert.Equal("Jet-A1", GetSetting("LorriViaUpdater", "MEN_3", "P_2_2_ITNAM"))
+            Assert.Equal(3.5, Val(GetSetting("LorriViaUpdater", "MEN_7", "P_1_VAL")))
             Assert.Equal(1, Count(b, "1,RSN"))
             Assert.False(b.Ecu.InApplication)
             Assert.Equal("Turbine-ECU 031A connected!", f.Status_Label.Text)
             Assert.True(f.Button5.Enabled)
 
+            ' List values outside their lists are saved as the nearest item, marked "!!!".
+            b.Ecu.Menus(3)(2).Value = -1
+            b.Ecu.Menus(3).Add(New EcuStub.Par With {.Name = "Start Mode", .Value = -1, .Max = 1, .ChangeEnabled = True, .Items = {"Auto", "Manual"}})
             b.Ecu.Menus(7)(0).Value = 78
             b.Click(f.Button5)
-            Assert.Matches("'Runs' +: 78", File.ReadAllText(f.ECU_savFile_G))
+            saved = File.ReadAllText(f.ECU_savFile_G)
+            Assert.Matches("'Runs' +: 78", saved)
+            Assert.Matches("'Fuel Type' +: !!!Kerosene\n'Test Limit' +: 5\n'Start Mode' +: !!!Auto\n", saved)
             Assert.Equal(2, Count(b, "1,RSN"))
             b.Click(f.Button10)
             Dim rs232 = WellaNex.My.MyProject.Forms.RS232
@@ -36,6 +45,7 @@ Public Class BackupTests
             Assert.Contains("S: 1,RTY,0", rs232.send.Text)
             Assert.Equal(" 0", rs232.TotalErrCnt_Label.Text)
         End Using
+        Threading.Thread.CurrentThread.CurrentCulture = culture
     End Sub
 
     <Fact>
