@@ -10,42 +10,45 @@ Public Class BackupTests
     Public Sub ConnectBacksUpOnceAndEcu2FileBacksUpAgain()
         Dim culture = Threading.Thread.CurrentThread.CurrentCulture
         Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("de-DE")
-        Using b As New Bench()
-            b.Ecu.Menus(7)(0).Value = 77
-            Dim f = b.Start()
-            File.Delete(f.ECU_savFile_G)
-            f.AutoRestoreLimits.Checked = True
-            f.SaveBasicPump.Checked = False
-            b.Connect()
-            Dim saved = File.ReadAllText(f.ECU_savFile_G)
-            Assert.Matches("Menu : 3\n'Max RPM' +: 120000\n'Max EGT' +: 750\n'Fuel Type' +: Diesel\n", saved)
-            Assert.Matches("'Runs' +: 77\n'Run Time' +: 3.5", saved)
-            Assert.DoesNotContain("Menu : 1", saved)
-            Assert.Equal(saved.TrimEnd(), WellaNex.My.MyProject.Forms.RS232.InfoText.Text.TrimEnd())
-            Assert.Equal("10231", GetSetting("LorriViaUpdater", "Settings", "SerNo"))
-            Assert.Equal("Jet-A1", GetSetting("LorriViaUpdater", "MEN_3", "P_2_2_ITNAM"))
-            Assert.Equal(3.5, Val(GetSetting("LorriViaUpdater", "MEN_7", "P_1_VAL")))
-            Assert.Equal(1, Count(b, "1,RSN"))
-            Assert.False(b.Ecu.InApplication)
-            Assert.Equal("Turbine-ECU 031A connected!", f.Status_Label.Text)
-            Assert.True(f.Button5.Enabled)
+        Try
+            Using b As New Bench()
+                b.Ecu.Menus(7)(0).Value = 77
+                Dim f = b.Start()
+                File.Delete(f.ECU_savFile_G)
+                f.AutoRestoreLimits.Checked = True
+                f.SaveBasicPump.Checked = False
+                b.Connect()
+                Dim saved = File.ReadAllText(f.ECU_savFile_G)
+                Assert.Matches("Menu : 3\n'Max RPM' +: 120000\n'Max EGT' +: 750\n'Fuel Type' +: Diesel\n", saved)
+                Assert.Matches("'Runs' +: 77\n'Run Time' +: 3.5", saved)
+                Assert.DoesNotContain("Menu : 1", saved)
+                Assert.Equal(saved.TrimEnd(), WellaNex.My.MyProject.Forms.RS232.InfoText.Text.TrimEnd())
+                Assert.Equal("10231", GetSetting("LorriViaUpdater", "Settings", "SerNo"))
+                Assert.Equal("Jet-A1", GetSetting("LorriViaUpdater", "MEN_3", "P_2_2_ITNAM"))
+                Assert.Equal(3.5, Val(GetSetting("LorriViaUpdater", "MEN_7", "P_1_VAL")))
+                Assert.Equal(1, Count(b, "1,RSN"))
+                Assert.False(b.Ecu.InApplication)
+                Assert.Equal("Turbine-ECU 031A connected!", f.Status_Label.Text)
+                Assert.True(f.Button5.Enabled)
 
-            ' List values outside their lists are saved as the nearest item, marked "!!!".
-            b.Ecu.Menus(3)(2).Value = -1
-            b.Ecu.Menus(3).Add(New EcuStub.Par With {.Name = "Start Mode", .Value = -1, .Max = 1, .ChangeEnabled = True, .Items = {"Auto", "Manual"}})
-            b.Ecu.Menus(7)(0).Value = 78
-            b.Click(f.Button5)
-            saved = File.ReadAllText(f.ECU_savFile_G)
-            Assert.Matches("'Runs' +: 78", saved)
-            Assert.Matches("'Fuel Type' +: !!!Kerosene\n'Test Limit' +: 5\n'Start Mode' +: !!!Auto\n", saved)
-            Assert.Equal(2, Count(b, "1,RSN"))
-            b.Click(f.Button10)
-            Dim rs232 = WellaNex.My.MyProject.Forms.RS232
-            Assert.True(rs232.Visible)
-            Assert.Contains("S: 1,RTY,0", rs232.send.Text)
-            Assert.Equal(" 0", rs232.TotalErrCnt_Label.Text)
-        End Using
-        Threading.Thread.CurrentThread.CurrentCulture = culture
+                ' List values outside their lists are saved as the nearest item, marked "!!!".
+                b.Ecu.Menus(3)(2).Value = -1
+                b.Ecu.Menus(3).Add(New EcuStub.Par With {.Name = "Start Mode", .Value = -1, .Max = 1, .ChangeEnabled = True, .Items = {"Auto", "Manual"}})
+                b.Ecu.Menus(7)(0).Value = 78
+                b.Click(f.Button5)
+                saved = File.ReadAllText(f.ECU_savFile_G)
+                Assert.Matches("'Runs' +: 78", saved)
+                Assert.Matches("'Fuel Type' +: !!!Kerosene\n'Test Limit' +: 5\n'Start Mode' +: !!!Auto\n", saved)
+                Assert.Equal(2, Count(b, "1,RSN"))
+                b.Click(f.Button10)
+                Dim rs232 = WellaNex.My.MyProject.Forms.RS232
+                Assert.True(rs232.Visible)
+                Assert.Contains("S: 1,RTY,0", rs232.send.Text)
+                Assert.Equal(" 0", rs232.TotalErrCnt_Label.Text)
+            End Using
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = culture
+        End Try
     End Sub
 
     <Fact>
