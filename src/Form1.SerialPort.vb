@@ -4,7 +4,6 @@ Imports System.Net
 Imports System.ComponentModel
 
 Partial Public Class Form1
-    Inherits System.Windows.Forms.Form
 
     ''' <summary>
     ''' Sorts DataAdr ascending with Data kept in step, so each byte keeps its address. Duplicates

@@ -1,5 +1,4 @@
 Partial Public Class Form1
-    Inherits System.Windows.Forms.Form
 
     ''' <summary>
     ''' Connects, reads boot and flash identity, fetches the firmware file named after the boot ID,

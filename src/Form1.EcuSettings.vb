@@ -3,7 +3,6 @@ Imports System.IO.Ports
 Imports System.Threading
 
 Partial Public Class Form1
-    Inherits System.Windows.Forms.Form
 
     Sub GetMenuSettingsFromECU()
         ' This runs only when a valid flash is reported and at least one auto-restore option is

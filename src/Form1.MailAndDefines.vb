@@ -6,7 +6,6 @@ Imports Srvtools
 
 
 Partial Public Class Form1
-    Inherits System.Windows.Forms.Form
 
     Private h As Short
 
