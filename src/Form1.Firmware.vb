@@ -5,7 +5,7 @@ Partial Public Class Form1
     ''' and starts the restore through Button5 when a restore option is ticked and the flash is
     ''' valid.
     ''' </summary>
-    Private Sub Button14_Click(sender As System.Object, e As System.EventArgs) Handles Connect_Button.Click 'CONNECT BUTTON
+    Private Sub Connect_Button_Click(sender As System.Object, e As System.EventArgs) Handles Connect_Button.Click 'CONNECT BUTTON
         Dim Rslt As Byte
         Dim ToUseFilename As String
         Dim ToUseFilename2 As String

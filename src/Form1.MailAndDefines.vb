@@ -74,7 +74,7 @@ Partial Public Class Form1
         Button8.Visible = All_Menus_Enabled_Flag
     End Sub
 
-    Private Sub Button6_Click_1(sender As Object, e As EventArgs) Handles Button6.Click
+    Private Sub Button6_Click(sender As Object, e As EventArgs) Handles Button6.Click
         ReWriteOldSettings2ECU(ECU_savFile_G)
     End Sub
 
@@ -106,7 +106,7 @@ Partial Public Class Form1
 
     End Sub
 
-    Private Sub CheckBox2_CheckedChanged(sender As Object, e As EventArgs) Handles SaveBasicPump.CheckedChanged
+    Private Sub SaveBasicPump_CheckedChanged(sender As Object, e As EventArgs) Handles SaveBasicPump.CheckedChanged
 
     End Sub
 
@@ -119,11 +119,11 @@ Partial Public Class Form1
         ReadLineTimer_TimeOut = True
     End Sub
 
-    Private Sub TextBox1_TextChanged_1(sender As Object, e As EventArgs) Handles EmailAdress.TextChanged
+    Private Sub EmailAdress_TextChanged(sender As Object, e As EventArgs) Handles EmailAdress.TextChanged
 
     End Sub
 
-    Private Sub TextBox1_LostFocus(sender As Object, e As EventArgs) Handles EmailAdress.LostFocus
+    Private Sub EmailAdress_LostFocus(sender As Object, e As EventArgs) Handles EmailAdress.LostFocus
         ' Written on every focus loss, so the stored address is the last text left in the box.
         SaveSetting("LorriViaUpdater", "Settings", "email", EmailAdress.Text)
     End Sub
@@ -132,7 +132,7 @@ Partial Public Class Form1
         SendMail("TestMail", 0, 1)
     End Sub
 
-    Private Sub Button10_Click_1(sender As Object, e As EventArgs) Handles Button10.Click
+    Private Sub Button10_Click(sender As Object, e As EventArgs) Handles Button10.Click
         RS232.Show()
         RS232.Enabled = True
     End Sub

@@ -241,7 +241,7 @@ OpenErr:
 
     End Sub
 
-    Private Sub Button1_Click(sender As Object, e As EventArgs) Handles ChangeComPort_Button.Click
+    Private Sub ChangeComPort_Button_Click(sender As Object, e As EventArgs) Handles ChangeComPort_Button.Click
         Call OpenSerialPort(Actual_UsedComIdx_G + 1)
 
     End Sub
@@ -309,12 +309,12 @@ FehlerTIMER:
     End Function
 
 
-    Private Sub Button3_Click(sender As Object, e As EventArgs) Handles ClosePort_Button.Click
+    Private Sub ClosePort_Button_Click(sender As Object, e As EventArgs) Handles ClosePort_Button.Click
         SerialPort1.Close()
         Label_UsedPort.Text = "---"
     End Sub
 
-    Private Sub Button4_Click(sender As Object, e As EventArgs)
+    Private Sub SyncAndReadInput_Click(sender As Object, e As EventArgs)
         Call SyncSTM32()
         Call Wait4RS232InData(1)
         Call ReadRS232InBuffer()
@@ -364,7 +364,7 @@ FehlerTIMER:
         InQ_Len = 0
     End Sub
 
-    Private Sub Button6_Click(sender As Object, e As EventArgs) Handles ECUProgram_Button.Click
+    Private Sub ECUProgram_Button_Click(sender As Object, e As EventArgs) Handles ECUProgram_Button.Click
         ProgramECU()
     End Sub
 
@@ -408,7 +408,7 @@ FehlerTIMER:
 
     End Sub
 
-    Private Sub Button2_Click(sender As Object, e As EventArgs)
+    Private Sub SendAck_Click(sender As Object, e As EventArgs)
         Call RS232ByteOut(ACK)
     End Sub
 
@@ -841,7 +841,7 @@ Next_ii:
 
     End Sub
 
-    Private Sub Button10_Click(sender As Object, e As EventArgs)
+    Private Sub EraseFlash_Click(sender As Object, e As EventArgs)
 
 
         Dim StartPage As Integer

@@ -3,7 +3,7 @@ Imports Renci.SshNet
 
 Public Class RS232
 
-    Private Sub Label1_Click(sender As Object, e As EventArgs) Handles BytesSent.Click
+    Private Sub BytesSent_Click(sender As Object, e As EventArgs) Handles BytesSent.Click
 
     End Sub
 
