@@ -36,7 +36,7 @@ Partial Public Class Form1
         ElseIf RadioButton3.Checked = True Then
             SerialPort1.BaudRate = 57600
         ElseIf RadioButton4.Checked = True Then
-            SerialPort1.BaudRate = 115200
+            SerialPort1.BaudRate = FastBaud115
         End If
         SerialPort1.Open() : ClrInQ()
         ' Up to 12 handshakes within a 15 s GeneralTimer window. Progress after k tries is

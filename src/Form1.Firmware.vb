@@ -278,8 +278,8 @@ EndJmp:
         FileOpen(1, FileName_G, OpenMode.Binary, OpenAccess.Read, OpenShare.Default, 1)
 
         ' Example: 5000 bytes give full pages 0 and 1, plus a 904-byte last page sent as page 2.
-        AnzBlocks = Int(AnzDataBytes / 2048)
-        SendDataCyclenum = AnzDataBytes - AnzBlocks * 2048
+        AnzBlocks = Int(AnzDataBytes / PAGESIZE)
+        SendDataCyclenum = AnzDataBytes - AnzBlocks * PAGESIZE
 
         ProgressBar1.Visible = True
         Percent_Label.Visible = True
@@ -292,13 +292,13 @@ EndJmp:
 
             Ix3 = 255
 
-            For Ix = 0 To 2047   'fill dataStream
+            For Ix = 0 To PAGESIZE - 1   'fill dataStream
                 Ix3 = Ix3 + 1
                 If Ix3 > 255 Then Ix3 = 0
                 FileGet(1, ByteToWrite)
                 ByteArray(Ix) = ByteToWrite
             Next
-            Rslt = TransmitDataBlock(2, IxBlock, 2048, 4)
+            Rslt = TransmitDataBlock(2, IxBlock, PAGESIZE, 4)
             If Rslt = 1 Then
                 RS232Sent_TextBox.Text = RS232Sent_TextBox.Text & vbLf & "Page:" & Str(IxBlock) & " prg ok!"
             Else
@@ -309,7 +309,7 @@ EndJmp:
             End If
 
 
-            Erg3 = Erg3 + 2048
+            Erg3 = Erg3 + PAGESIZE
             ProgressBar1.Value = Erg3 / AnzDataBytes * 100
             Percent_Label.Text = Str(ProgressBar1.Value) & "%"
 
@@ -358,9 +358,9 @@ oNeXt:
                 ReWriteOldSettings2ECU(ECU_savFile_G)
                 Status_Label.Text = "Device programmed, data restored!"
             Else
-                ' 6 is the Yes result of MsgBox, so AutoRestart acts like answering Yes.
-                If AutoRestart.Checked = True Then Inp = 6 Else Inp = MsgBox("Re-Start device now ?", MsgBoxStyle.YesNo, "Reboot Device")
-                If Inp = 6 Then
+                ' AutoRestart acts like answering Yes.
+                If AutoRestart.Checked = True Then Inp = vbYes Else Inp = MsgBox("Re-Start device now ?", MsgBoxStyle.YesNo, "Reboot Device")
+                If Inp = vbYes Then
                     Rslt = TransmitDataBlock(4, 0, 0, 2)
                     ProgressBar1.Visible = False
                     Percent_Label.Visible = False
@@ -670,7 +670,7 @@ FileInfoErr:
         Loop
 
         ' Positions that receive nothing hold 128 instead of leftovers from an earlier reply.
-        For Ix4 = 0 To 2048 + 2
+        For Ix4 = 0 To PAGESIZE + 2
             ByteArray(Ix4) = 128
         Next
         Ix4 = 0
@@ -684,7 +684,7 @@ FileInfoErr:
         ' result is then capped at 2048.
         If ByteArray(1) > 11 Then ByteArray(1) = 11
         Anz2 = ByteArray(0) + (ByteArray(1) * 256)
-        If Anz2 > 2048 Then Anz2 = 2048
+        If Anz2 > PAGESIZE Then Anz2 = PAGESIZE
         AnzBytes_G = Anz2
 
         Cs = 0

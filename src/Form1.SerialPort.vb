@@ -128,9 +128,8 @@ Partial Public Class Form1
 
         For ii = 0 To EndIdx_G
 
-            ' 8 * 1024 * 1024 * 16 = 134217728 = &H8000000. Any address below it clears the whole
-            ' buffer and returns 2.
-            If DataAdr(ii) < 8 * 1024 * 1024 * 16 Then
+            ' Any address below FLASH_START_ADR (&H8000000) clears the whole buffer and returns 2.
+            If DataAdr(ii) < FLASH_START_ADR Then
                 MsgBox("Adress-RangeError-> buffer cleared Adr=" & Hex(DataAdr(ii)), MsgBoxStyle.OkCancel)
                 ClrDataBuffer()
                 Return 2
@@ -259,9 +258,9 @@ OpenErr:
                 End If
             Loop
             If Wait4SyncFlag Then
-                ' &H7F is the byte the STM32 system bootloader uses to detect the baud rate. It is
+                ' SYNC is the byte the STM32 system bootloader uses to detect the baud rate. It is
                 ' resent on every tick until an ACK is received.
-                Call RS232ByteOut(&H7F)
+                Call RS232ByteOut(SYNC)
             End If
         End If
         On Error GoTo 0
@@ -505,7 +504,7 @@ FehlerTIMER:
         Dim CMD_Len As Byte
         Dim ii As Integer
         Dim FlashStartAdr As Integer
-        FlashStartAdr = &H8000000
+        FlashStartAdr = FLASH_START_ADR
         ' &H8000000 splits to 08 00 00 00. It is sent most significant byte first, and the XOR
         ' checksum is 08.
         StartAdr(0) = FlashStartAdr And &HFF

@@ -241,7 +241,7 @@ Partial Public Class Form1
             Data(i) = &HFF
             DataAdr(i) = EMPTY_ADRESS
             i = i + 1
-        Loop While i <= 262143
+        Loop While i <= MAXBUFLEN - 1
         DataPtr = 0
 
     End Sub
