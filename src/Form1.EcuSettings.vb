@@ -58,7 +58,6 @@ Partial Public Class Form1
             If Men_Used(m) Then
                 s = s & "----------" & Men_MenName(m) & " Menu ----------" & Chr(10)
                 s = s & "Menu :" & Str(m) & Chr(10)
-                Dim mn As String = "MEN_" & Format(m, "")
                 For p = 0 To Men_AnzMenPar(m) - 1
                     s = s & f1 & Men_ParName(m, p) & f1 & Space(20 - Len(Men_ParName(m, p))) & ": "
                     If Men_ItSel(m, p) Then ' Check only List-Parameters...
@@ -165,7 +164,7 @@ Get_Kommas:
             While d <> "," And Asc(d) <> 13    ' most ECU-com ends with Chr(13)
                 If i = 5 And d = "." Or d = "," Then myErr = True
                 c = c & d : d = Mid(cDat, cpos, 1) : cpos = cpos + 1
-            End While : ComPar_s(i) = c : Dim lev As Double = Val(ComPar_s(i)) : ComPar_val(i) = lev : c = "" : i = i + 1
+            End While : ComPar_s(i) = c : ComPar_val(i) = Val(ComPar_s(i)) : c = "" : i = i + 1
         End While : ComPar_Anz = i - 3
         ' Only the listed codes set ErrCode_g. An unknown status, or any WSA reply, leaves it at
         ' 0.

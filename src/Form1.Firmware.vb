@@ -8,7 +8,6 @@ Partial Public Class Form1
     Private Sub Connect_Button_Click(sender As System.Object, e As System.EventArgs) Handles Connect_Button.Click 'CONNECT BUTTON
         Dim Rslt As Byte
         Dim ToUseFilename As String
-        Dim ToUseFilename2 As String
 
         AutoRestoreLimits.Enabled = False
         ECU_file_assigned_G = False
@@ -121,9 +120,7 @@ ReConnectJmp:
 
         ' The file name comes from the boot ID, e.g. boot ID bytes &H1A and &H03 with erased
         ' subcode give "JC-031A.bin".
-        ToUseFilename = "JC-" 'construct filename
-        ToUseFilename2 = Make2DigitHex(ECU_Boot_Id_Lb_G, ECU_Boot_Id_Hb_G, ECU_Boot_HARDWARE_AND_SUBCODE_Lb_G, ECU_Boot_HARDWARE_AND_SUBCODE_Hb_G)
-        ToUseFilename = ToUseFilename & ToUseFilename2 & ".bin"
+        ToUseFilename = "JC-" & Make2DigitHex(ECU_Boot_Id_Lb_G, ECU_Boot_Id_Hb_G, ECU_Boot_HARDWARE_AND_SUBCODE_Lb_G, ECU_Boot_HARDWARE_AND_SUBCODE_Hb_G) & ".bin" 'construct filename
 
         If CopyFileFromWeb2Local(ToUseFilename) Then
             Beep()
@@ -198,7 +195,6 @@ EndJmp:
         Dim Zz2 As String
         Dim Zz3 As String
         Dim Zz4 As String
-        Dim ZZReturn As String
 
         Zz = "00" + Hex(lb)   'lowbyte 1st part of version
         Zz = Strings.Right(Zz, 2)
@@ -219,8 +215,7 @@ EndJmp:
             Zz4 = ""
         End If
 
-        ZZReturn = Zz2 & Zz & Zz3 & Zz4
-        Make2DigitHex = ZZReturn
+        Make2DigitHex = Zz2 & Zz & Zz3 & Zz4
     End Function
 
     ''' <summary>
@@ -234,7 +229,6 @@ EndJmp:
         Dim Rslt As Byte
         Dim Inp As Byte
         Dim IxBlock As UInt16
-        Dim Ix3 As Int16
         Dim SendDataCyclenum As Int32
         Dim Erg3 As UInt32
         Dim NumPageErr As Int16 = 0
@@ -290,11 +284,7 @@ EndJmp:
         For IxBlock = 0 To AnzBlocks - 1
             My.Application.DoEvents()
 
-            Ix3 = 255
-
             For Ix = 0 To PAGESIZE - 1   'fill dataStream
-                Ix3 = Ix3 + 1
-                If Ix3 > 255 Then Ix3 = 0
                 FileGet(1, ByteToWrite)
                 ByteArray(Ix) = ByteToWrite
             Next
@@ -445,12 +435,12 @@ EndWOCheckJumpLabel2:
         FILE_Flash_Id_Hb_G = Inb
 
         FileGet(2, Inb)
-        FILE_FlashSoftwareVersionLo_G = Val(Inb)
+        FILE_FlashSoftwareVersionLo_G = Inb
         FileGet(2, Inb)
         FILE_FlashSoftwareVersionLo_G = FILE_FlashSoftwareVersionLo_G Or (CInt(Inb) << 8)
 
         FileGet(2, Inb)
-        FILE_FlashSoftwareVersionHi_G = Val(Inb)
+        FILE_FlashSoftwareVersionHi_G = Inb
         FileGet(2, Inb)
         FILE_FlashSoftwareVersionHi_G = FILE_FlashSoftwareVersionHi_G Or (CInt(Inb) << 8)
 
@@ -540,7 +530,7 @@ FileInfoErr:
 
         ECU_FlashSoftwareVersionLo_G = ByteArray(22)
         ECU_FlashSoftwareVersionLo_G = ECU_FlashSoftwareVersionLo_G Or (CInt(ByteArray(23)) << 8)
-        ECU_FlashSoftwareVersionHi_G = Val(ByteArray(24))
+        ECU_FlashSoftwareVersionHi_G = ByteArray(24)
         ECU_FlashSoftwareVersionHi_G = ECU_FlashSoftwareVersionHi_G Or (CInt(ByteArray(25)) << 8)
 
         ' Version words above 65000 are capped before the version number is built.

@@ -369,9 +369,8 @@ FehlerTIMER:
 
 
     Private Sub ReadRS232InBuffer()
-        Dim a As Byte
         Do While SerialPort1.BytesToRead <> 0
-            a = GetRS232Byte()
+            GetRS232Byte()
         Loop
     End Sub
     Private Sub RS232ByteOut(b As Byte)
@@ -525,7 +524,7 @@ FehlerTIMER:
         CheckSum = Not CMD_Len
         Call RS232ByteOut(CMD_Len)
         Call RS232ByteOut(CheckSum)
-        Call Wait4RS232InData(CInt(3 + CMD_Len))
+        Call Wait4RS232InData(3 + CMD_Len)
 
         Call ReadRS232InBuffer()
         Exit Sub
@@ -730,10 +729,8 @@ HELPERROR:
     End Sub
     Private Function ReadByteFromFile() As Byte
         Dim b As Byte
-        Dim LP As Long
         On Error GoTo FehlerRead
 
-        LP = Loc(1)     'Test
         FileGet(1, b)
         b = DeCode(b, Pos_G)
         If Pos_G < 255 Then
@@ -933,9 +930,9 @@ Next_ii:
         ' Returns the zero-based page holding byte offset Size. For example, offset 1023 gives 0
         ' and offset 2048 gives 2.
         If (Size Mod PAGE_SIZE) <> 0 Then
-            NoP = Int(CDbl(Size) / CDbl(PAGE_SIZE)) + 1
+            NoP = Int(Size / PAGE_SIZE) + 1
         Else
-            NoP = Int(CDbl(Size) / CDbl(PAGE_SIZE))
+            NoP = Int(Size / PAGE_SIZE)
         End If
         GetPageCnt = NoP - 1
     End Function
