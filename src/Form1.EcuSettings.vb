@@ -51,15 +51,15 @@ Partial Public Class Form1
         Next k : GeneralTimer.Enabled = False
     End Sub
     Sub WriteEnvironment2Disk(ByVal FileName As String)
-        Dim m, p As Integer : Dim anz As Integer : Dim s As String : Dim f1 As String
-        f1 = "'"
+        Dim m, p As Integer : Dim anz As Integer : Dim s As String : Dim Quote As String
+        Quote = "'"
         s = ""
         For m = 0 To AnzMenus
             If Men_Used(m) Then
                 s = s & "----------" & Men_MenName(m) & " Menu ----------" & Chr(10)
                 s = s & "Menu :" & Str(m) & Chr(10)
                 For p = 0 To Men_AnzMenPar(m) - 1
-                    s = s & f1 & Men_ParName(m, p) & f1 & Space(20 - Len(Men_ParName(m, p))) & ": "
+                    s = s & Quote & Men_ParName(m, p) & Quote & Space(20 - Len(Men_ParName(m, p))) & ": "
                     If Men_ItSel(m, p) Then ' Check only List-Parameters...
                         On Error GoTo Limit_Errx
                         ' For list parameters the value is the index into the item names. An index

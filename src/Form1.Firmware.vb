@@ -191,31 +191,31 @@ EndJmp:
     ''' 255) gives "031A"; (&amp;H1A, &amp;H03, 1, 2) gives "031A0102".
     ''' </summary>
     Private Function Make2DigitHex(lb As Byte, hb As Byte, lb2 As Byte, hb2 As Byte) As String
-        Dim Zz As String
-        Dim Zz2 As String
-        Dim Zz3 As String
-        Dim Zz4 As String
+        Dim LbHex As String
+        Dim HbHex As String
+        Dim Lb2Hex As String
+        Dim Hb2Hex As String
 
-        Zz = "00" + Hex(lb)   'lowbyte 1st part of version
-        Zz = Strings.Right(Zz, 2)
+        LbHex = "00" + Hex(lb)   'lowbyte 1st part of version
+        LbHex = Strings.Right(LbHex, 2)
 
-        Zz2 = Strings.Right("00" + Hex(hb), 2) 'hybrid or adc
+        HbHex = Strings.Right("00" + Hex(hb), 2) 'hybrid or adc
 
         If lb2 = 255 Then lb2 = 0
         If hb2 = 255 Then hb2 = 0
 
-        Zz3 = "00" + Hex(lb2) 'SubCode
-        Zz3 = Strings.Right(Zz3, 2)
+        Lb2Hex = "00" + Hex(lb2) 'SubCode
+        Lb2Hex = Strings.Right(Lb2Hex, 2)
 
-        Zz4 = "00" + Hex(hb2) 'version 3 byte part of version
-        Zz4 = Strings.Right(Zz4, 2)
+        Hb2Hex = "00" + Hex(hb2) 'version 3 byte part of version
+        Hb2Hex = Strings.Right(Hb2Hex, 2)
 
         If (lb2 = 0) And (hb2 = 0) Then
-            Zz3 = ""
-            Zz4 = ""
+            Lb2Hex = ""
+            Hb2Hex = ""
         End If
 
-        Make2DigitHex = Zz2 & Zz & Zz3 & Zz4
+        Make2DigitHex = HbHex & LbHex & Lb2Hex & Hb2Hex
     End Function
 
     ''' <summary>
@@ -229,8 +229,8 @@ EndJmp:
         Dim Rslt As Byte
         Dim Inp As Byte
         Dim IxBlock As UInt16
-        Dim SendDataCyclenum As Int32
-        Dim Erg3 As UInt32
+        Dim LastPageLen As Int32
+        Dim BytesDone As UInt32
         Dim NumPageErr As Int16 = 0
 
         Abort_Button.Enabled = False
@@ -273,12 +273,12 @@ EndJmp:
 
         ' Example: 5000 bytes give full pages 0 and 1, plus a 904-byte last page sent as page 2.
         AnzBlocks = Int(AnzDataBytes / PAGESIZE)
-        SendDataCyclenum = AnzDataBytes - AnzBlocks * PAGESIZE
+        LastPageLen = AnzDataBytes - AnzBlocks * PAGESIZE
 
         ProgressBar1.Visible = True
         Percent_Label.Visible = True
 
-        Erg3 = 0
+        BytesDone = 0
         RS232Sent_TextBox.Text = ""
 
         For IxBlock = 0 To AnzBlocks - 1
@@ -299,18 +299,18 @@ EndJmp:
             End If
 
 
-            Erg3 = Erg3 + PAGESIZE
-            ProgressBar1.Value = Erg3 / AnzDataBytes * 100
+            BytesDone = BytesDone + PAGESIZE
+            ProgressBar1.Value = BytesDone / AnzDataBytes * 100
             Percent_Label.Text = Str(ProgressBar1.Value) & "%"
 
         Next
 
-        If SendDataCyclenum Then 'send rest of data
-            For Ix = 0 To SendDataCyclenum - 1   'fill dataStream
+        If LastPageLen Then 'send rest of data
+            For Ix = 0 To LastPageLen - 1   'fill dataStream
                 FileGet(1, ByteToWrite)
                 ByteArray(Ix) = ByteToWrite
             Next
-            Rslt = TransmitDataBlock(2, AnzBlocks, SendDataCyclenum, 4)
+            Rslt = TransmitDataBlock(2, AnzBlocks, LastPageLen, 4)
             If Rslt = 1 Then
                 RS232Sent_TextBox.Text = RS232Sent_TextBox.Text & vbLf & "Page:" & Str(IxBlock) & " prg ok!"
             Else
@@ -318,8 +318,8 @@ EndJmp:
                 RS232Sent_TextBox.Text = RS232Sent_TextBox.Text & vbLf & "Page:" & Str(IxBlock) & " prg ERR"
             End If
 
-            Erg3 = Erg3 + SendDataCyclenum
-            ProgressBar1.Value = Erg3 / AnzDataBytes * 100
+            BytesDone = BytesDone + LastPageLen
+            ProgressBar1.Value = BytesDone / AnzDataBytes * 100
             Percent_Label.Text = Str(ProgressBar1.Value) & "%"
 
         End If
@@ -405,8 +405,8 @@ EndWOCheckJumpLabel2:
     ''' </summary>
     Private Sub ShwFileInfo()
         Dim Inb As Byte
-        Dim Ix2 As UInt32
-        Dim Ix4 As UInt32
+        Dim Ix As UInt32
+        Dim TrailerPos As UInt32
         Dim IFlt As Single
 
         If Not ECU_file_assigned_G Then GoTo FileInfoErr
@@ -415,14 +415,14 @@ EndWOCheckJumpLabel2:
         On Error GoTo FileInfoErr
         FileOpen(2, FileName_G, OpenMode.Binary, OpenAccess.Read, OpenShare.Default)
 
-        Ix4 = AnzDataBytesFILE_G - 28
+        TrailerPos = AnzDataBytesFILE_G - 28
         ' Steps over everything before the trailer one byte at a time.
-        For Ix2 = 1 To Ix4
+        For Ix = 1 To TrailerPos
             FileGet(2, Inb)
         Next
 
         FILE_FlashVersionText_G = ""
-        For Ix2 = 1 To 16
+        For Ix = 1 To 16
             FileGet(2, Inb)
             ' Zero bytes are dropped, so padded text comes out shorter.
             If Inb Then FILE_FlashVersionText_G = FILE_FlashVersionText_G & Chr(Inb)
@@ -449,15 +449,15 @@ EndWOCheckJumpLabel2:
         ' correctly while minor and revision stay below 100.
         FILE_FlashSoftVersion_G = FILE_FlashSoftwareVersionHi_G
 
-        Ix2 = FILE_FlashSoftwareVersionLo_G
-        Ix2 = Ix2 And &HFF00
-        Ix2 = Ix2 / 256
-        IFlt = Ix2
+        Ix = FILE_FlashSoftwareVersionLo_G
+        Ix = Ix And &HFF00
+        Ix = Ix / 256
+        IFlt = Ix
         FILE_FlashSoftVersion_G = FILE_FlashSoftVersion_G + (IFlt * 0.01)
 
-        Ix2 = FILE_FlashSoftwareVersionLo_G 'revision
-        Ix2 = Ix2 And &HFF
-        IFlt = Ix2
+        Ix = FILE_FlashSoftwareVersionLo_G 'revision
+        Ix = Ix And &HFF
+        IFlt = Ix
         FILE_FlashSoftVersion_G = FILE_FlashSoftVersion_G + (IFlt * 0.0001)
 
         FileGet(2, Inb)
@@ -518,12 +518,12 @@ FileInfoErr:
     ''' 51-54, hardware/subcode 55-56, CRC 57-60.
     ''' </summary>
     Private Sub AssignBuffer2ID()
-        Dim Ix2 As UInt16
+        Dim Ix As UInt16
         Dim IFlt As Single
 
         ECU_FlashVersionText_G = ""
-        For Ix2 = 4 To 19
-            If ByteArray(Ix2) Then ECU_FlashVersionText_G = ECU_FlashVersionText_G & Chr(ByteArray(Ix2))
+        For Ix = 4 To 19
+            If ByteArray(Ix) Then ECU_FlashVersionText_G = ECU_FlashVersionText_G & Chr(ByteArray(Ix))
         Next
         ECU_Flash_Id_Lb_G = ByteArray(20)
         ECU_Flash_Id_Hb_G = ByteArray(21)
@@ -540,14 +540,14 @@ FileInfoErr:
         ' Same version formula as the file trailer, so the two values can be compared in
         ' ProgramECU.
         ECU_FlashSoftVersion_G = ECU_FlashSoftwareVersionHi_G 'major
-        Ix2 = ECU_FlashSoftwareVersionLo_G
-        Ix2 = Ix2 And &HFF00
-        Ix2 = Ix2 / 256
-        IFlt = Ix2
+        Ix = ECU_FlashSoftwareVersionLo_G
+        Ix = Ix And &HFF00
+        Ix = Ix / 256
+        IFlt = Ix
         ECU_FlashSoftVersion_G = ECU_FlashSoftVersion_G + (IFlt * 0.01)
-        Ix2 = ECU_FlashSoftwareVersionLo_G 'revision
-        Ix2 = Ix2 And &HFF
-        IFlt = Ix2
+        Ix = ECU_FlashSoftwareVersionLo_G 'revision
+        Ix = Ix And &HFF
+        IFlt = Ix
         ECU_FlashSoftVersion_G = ECU_FlashSoftVersion_G + (IFlt * 0.0001)
 
         ECU_Flash_HARDWARE_AND_SUBCODE_Lb_G = ByteArray(26)
@@ -560,8 +560,8 @@ FileInfoErr:
         ECU_FlashValid_G = ByteArray(32)
 
         ECU_BootVersionText_G = ""
-        For Ix2 = 33 To 48
-            If ByteArray(Ix2) Then ECU_BootVersionText_G = ECU_BootVersionText_G & Chr(ByteArray(Ix2))
+        For Ix = 33 To 48
+            If ByteArray(Ix) Then ECU_BootVersionText_G = ECU_BootVersionText_G & Chr(ByteArray(Ix))
         Next
         ECU_Boot_Id_Lb_G = ByteArray(49)
         ECU_Boot_Id_Hb_G = ByteArray(50)
@@ -607,14 +607,14 @@ FileInfoErr:
         ECU_BootSoftwareVersionHi_G = ECU_BootSoftwareVersionHi_G Or (CInt(ByteArray(54)) << 8)
 
         ECU_BootSoftVersion_G = ECU_BootSoftwareVersionHi_G 'major
-        Ix2 = ECU_BootSoftwareVersionLo_G
-        Ix2 = Ix2 And &HFF00
-        Ix2 = Ix2 / 256
-        IFlt = Ix2
+        Ix = ECU_BootSoftwareVersionLo_G
+        Ix = Ix And &HFF00
+        Ix = Ix / 256
+        IFlt = Ix
         ECU_BootSoftVersion_G = ECU_BootSoftVersion_G + (IFlt * 0.01)
-        Ix2 = ECU_BootSoftwareVersionLo_G 'revision
-        Ix2 = Ix2 And &HFF
-        IFlt = Ix2
+        Ix = ECU_BootSoftwareVersionLo_G 'revision
+        Ix = Ix And &HFF
+        IFlt = Ix
         ECU_BootSoftVersion_G = ECU_BootSoftVersion_G + (IFlt * 0.0001)
 
         ECU_Boot_HARDWARE_AND_SUBCODE_Lb_G = ByteArray(55)
@@ -628,11 +628,11 @@ FileInfoErr:
     End Sub
 
     Private Sub AssignBuf2UUID()
-        Dim Ix2 As Int32
+        Dim Ix As Int32
 
         ECU_UUID_Text_G = ""
-        For Ix2 = 4 To 27
-            If ByteArray(Ix2) Then ECU_UUID_Text_G = ECU_UUID_Text_G & Chr(ByteArray(Ix2))
+        For Ix = 4 To 27
+            If ByteArray(Ix) Then ECU_UUID_Text_G = ECU_UUID_Text_G & Chr(ByteArray(Ix))
         Next
     End Sub
 
@@ -642,14 +642,14 @@ FileInfoErr:
     ''' matches and 0 otherwise.
     ''' </summary>
     Private Function AssignInQData2Buff() As Byte
-        Dim Ma2 As Byte
-        Dim Ix4 As Int16
-        Dim Anz2 As Int16
+        Dim Rslt As Byte
+        Dim Ix As Int16
+        Dim AnzBytes As Int16
         Dim Cs As UInt32
         Dim CsLb As Byte
         Dim CsHb As Byte
-        Dim ZzLb As Byte
-        Dim ZzHb As Byte
+        Dim RxCsLb As Byte
+        Dim RxCsHb As Byte
 
         ' The read loop below stops as soon as no byte is waiting, so this pause lets the whole
         ' reply arrive first. TimeOut_Cnt is counted down outside this method, so DoEvents must
@@ -660,44 +660,44 @@ FileInfoErr:
         Loop
 
         ' Positions that receive nothing hold 128 instead of leftovers from an earlier reply.
-        For Ix4 = 0 To PAGESIZE + 2
-            ByteArray(Ix4) = 128
+        For Ix = 0 To PAGESIZE + 2
+            ByteArray(Ix) = 128
         Next
-        Ix4 = 0
+        Ix = 0
 
         While SerialPort1.BytesToRead
-            ByteArray(Ix4) = SerialPort1.ReadByte
-            Ix4 = Ix4 + 1
+            ByteArray(Ix) = SerialPort1.ReadByte
+            Ix = Ix + 1
         End While
 
         ' Length is capped in two steps: a high byte above 11 becomes 11 (at most 3071), and the
         ' result is then capped at 2048.
         If ByteArray(1) > 11 Then ByteArray(1) = 11
-        Anz2 = ByteArray(0) + (ByteArray(1) * 256)
-        If Anz2 > PAGESIZE Then Anz2 = PAGESIZE
-        AnzBytes_G = Anz2
+        AnzBytes = ByteArray(0) + (ByteArray(1) * 256)
+        If AnzBytes > PAGESIZE Then AnzBytes = PAGESIZE
+        AnzBytes_G = AnzBytes
 
         Cs = 0
         ' Example: a length of 57 sums indices 2 to 60 and compares the result with index 61 (low
         ' byte) and index 62 (high byte).
-        For Ix4 = 2 To Anz2 + 2 + 1 'only payload +cmdbyte
-            Cs = Cs + ByteArray(Ix4)
+        For Ix = 2 To AnzBytes + 2 + 1 'only payload +cmdbyte
+            Cs = Cs + ByteArray(Ix)
         Next
         Cs = Cs And 65535
 
         CsLb = Cs And 255
         CsHb = (Cs >> 8) And 255
-        ZzLb = ByteArray(Anz2 + 4)
-        ZzHb = ByteArray(Anz2 + 5)
+        RxCsLb = ByteArray(AnzBytes + 4)
+        RxCsHb = ByteArray(AnzBytes + 5)
         SubCmd_G = ByteArray(3)
 
-        If CsLb = ZzLb And CsHb = ZzHb Then
-            Ma2 = 1
+        If CsLb = RxCsLb And CsHb = RxCsHb Then
+            Rslt = 1
         Else
-            Ma2 = 0
+            Rslt = 0
         End If
 
-        Return Ma2
+        Return Rslt
     End Function
 
 End Class

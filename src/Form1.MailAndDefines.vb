@@ -266,7 +266,7 @@ Partial Public Class Form1
         Dim l As Integer
 
         Dim c As Integer
-        Dim i As String
+        Dim FirstChar As String
         Dim f As Integer
 
         Dim z As Integer
@@ -410,9 +410,9 @@ Partial Public Class Form1
                     l1a = l1a.TrimEnd
                 End If
                 Marks = Mid(l1a, 1, 2)
-                i = Mid(l1a, 1, 1)
+                FirstChar = Mid(l1a, 1, 1)
 
-                If Marks <> "//" And i <> "" Then
+                If Marks <> "//" And FirstChar <> "" Then
                     SplitDefine(l1a)
                     If CmdS = "#define" Then
                         ' Every #define in the definitions header starts a new variant: its number
@@ -480,9 +480,9 @@ Partial Public Class Form1
                         l1a = l1a.TrimEnd
                     End If
                     Marks = Mid(l1a, 1, 2)
-                    i = Mid(l1a, 1, 1)
+                    FirstChar = Mid(l1a, 1, 1)
 
-                    If Marks <> "//" And i <> "" Then
+                    If Marks <> "//" And FirstChar <> "" Then
                         ' Every evaluated line is copied once per variant, so -out.h holds the
                         ' version-defines lines repeated anzd times.
                         file2.WriteLine(l1a)

@@ -468,15 +468,15 @@ FehlerTIMER:
 
     Private Sub Timer2_Tick(sender As Object, e As EventArgs) Handles Timer2.Tick
         ' Counts down and stays at zero.
-        If FiftyMsDelay <> 0 Then
-            FiftyMsDelay = FiftyMsDelay - 1
+        If HalfSecondDelay <> 0 Then
+            HalfSecondDelay = HalfSecondDelay - 1
         End If
 
     End Sub
 
-    Private Sub Do50msDelay(d As Integer)
+    Private Sub DoHalfSecondDelay(d As Integer)
         Timer2.Enabled = False
-        FiftyMsDelay = d
+        HalfSecondDelay = d
 
         ' Each tick is 500 ms, so d ticks wait about d * 0.5 s. For example, d = 2 waits about 1
         ' s.
@@ -489,7 +489,7 @@ FehlerTIMER:
         Loop While WaitDelay() = 0
     End Sub
     Public Function WaitDelay()
-        If FiftyMsDelay = 0 Then Return 1
+        If HalfSecondDelay = 0 Then Return 1
         Return 0
     End Function
 

@@ -23,7 +23,7 @@ Partial Public Class Form1
     Public Wait4SyncFlag As Boolean = False
     Public STM32_Present As Boolean = False
 
-    Public FiftyMsDelay As Integer
+    Public HalfSecondDelay As Integer
     Public InQ(3000) As Byte
     Public InQ_Len As Integer
     Public CheckSum As Byte
